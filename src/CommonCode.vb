@@ -15,15 +15,16 @@ Public Class CommonCode
 
         ' The path is relative to the working directory, and the file's first table must have Name
         ' and Id columns. Errors reach the caller.
-        Dim xmlr As XmlTextReader = New XmlTextReader("Xml/" + xmlFile + ".xml")
-        ' This stops the reader from fetching external DTDs or entities named in the file.
-        xmlr.XmlResolver = Nothing
-        Dim ds As New DataSet
+        Using xmlr As XmlTextReader = New XmlTextReader("Xml/" + xmlFile + ".xml")
+            ' This stops the reader from fetching external DTDs or entities named in the file.
+            xmlr.XmlResolver = Nothing
+            Dim ds As New DataSet
 
-        ds.ReadXml(xmlr)
-        Combo.DataSource = ds.Tables(0)
-        Combo.DisplayMember = "Name"
-        Combo.ValueMember = "Id"
+            ds.ReadXml(xmlr)
+            Combo.DataSource = ds.Tables(0)
+            Combo.DisplayMember = "Name"
+            Combo.ValueMember = "Id"
+        End Using
     End Sub
     ''' <summary>
     ''' RandomNo is one row index used across the D1, D2, D3 and Ans tables, so each table needs at
@@ -31,19 +32,20 @@ Public Class CommonCode
     ''' </summary>
     Public Sub getRandomNo(ByVal xmlFile As String, ByVal RandomNo As Integer, ByRef D1 As Label, ByRef D2 As Label, ByRef D3 As Label, ByRef Ans As Long)
         Try
-            Dim xmlr As XmlTextReader = New XmlTextReader("Xml/" + xmlFile + ".xml")
-            xmlr.XmlResolver = Nothing
-            Dim ds As New DataSet
+            Using xmlr As XmlTextReader = New XmlTextReader("Xml/" + xmlFile + ".xml")
+                xmlr.XmlResolver = Nothing
+                Dim ds As New DataSet
 
-            ds.ReadXml(xmlr)
-            D1.Text = ds.Tables("D1").Rows(RandomNo).Item(0).ToString().Trim()
-            D2.Text = ds.Tables("D2").Rows(RandomNo).Item(0).ToString().Trim()
-            D3.Text = ds.Tables("D3").Rows(RandomNo).Item(0).ToString().Trim()
-            ' Ans is assigned last, so it keeps its earlier value if any step fails, while labels
-            ' already set keep their new text.
-            Ans = CLng(ds.Tables("Ans").Rows(RandomNo).Item(0).ToString().Trim())
+                ds.ReadXml(xmlr)
+                D1.Text = ds.Tables("D1").Rows(RandomNo).Item(0).ToString().Trim()
+                D2.Text = ds.Tables("D2").Rows(RandomNo).Item(0).ToString().Trim()
+                D3.Text = ds.Tables("D3").Rows(RandomNo).Item(0).ToString().Trim()
+                ' Ans is assigned last, so it keeps its earlier value if any step fails; the error
+                ' reaches the caller, and labels already set keep their new text.
+                Ans = CLng(ds.Tables("Ans").Rows(RandomNo).Item(0).ToString().Trim())
+            End Using
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public Sub Log(ByVal logMessage As String, ByVal w As TextWriter)
@@ -186,19 +188,20 @@ Public Class CommonCode
 
     Public Function getInternetConnection() As Boolean
         Try
-            Dim pingSender As New Ping()
-            Dim address As String = "google.co.in"
-            Dim buffer As Byte() = New Byte(31) {}
-            Dim timeout As Integer = 1000
-            Dim options As New PingOptions()
-            ' Any exception, such as a failed name lookup, is reported as no connection. The
-            ' timeout is 1000 ms and the payload is 32 bytes.
-            Dim reply As PingReply = pingSender.Send(address, timeout, buffer, options)
-            If reply.Status = IPStatus.Success Then
-                Return True
-            Else
-                Return False
-            End If
+            Using pingSender As New Ping()
+                Dim address As String = "google.co.in"
+                Dim buffer As Byte() = New Byte(31) {}
+                Dim timeout As Integer = 1000
+                Dim options As New PingOptions()
+                ' Any exception, such as a failed name lookup, is reported as no connection. The
+                ' timeout is 1000 ms and the payload is 32 bytes.
+                Dim reply As PingReply = pingSender.Send(address, timeout, buffer, options)
+                If reply.Status = IPStatus.Success Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         Catch ex As Exception
             Return False
         End Try

@@ -26,7 +26,7 @@ Public Class CommonCodeTests
         common.getRandomNo("Problems", 1, D1, D2, D3, answer)
         Assert.Equal({"56", "/", "8"}, {D1.Text, D2.Text, D3.Text})
         Assert.Equal(7L, answer)
-        common.getRandomNo("Problems", 2, D1, D2, D3, answer)
+        Assert.Throws(Of IndexOutOfRangeException)(Sub() common.getRandomNo("Problems", 2, D1, D2, D3, answer))
         Assert.Equal(7L, answer)
     End Sub
 
