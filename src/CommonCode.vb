@@ -31,22 +31,18 @@ Public Class CommonCode
     ''' least RandomNo + 1 rows.
     ''' </summary>
     Public Sub getRandomNo(ByVal xmlFile As String, ByVal RandomNo As Integer, ByRef D1 As Label, ByRef D2 As Label, ByRef D3 As Label, ByRef Ans As Long)
-        Try
-            Using xmlr As XmlTextReader = New XmlTextReader("Xml/" + xmlFile + ".xml")
-                xmlr.XmlResolver = Nothing
-                Dim ds As New DataSet
+        Using xmlr As XmlTextReader = New XmlTextReader("Xml/" + xmlFile + ".xml")
+            xmlr.XmlResolver = Nothing
+            Dim ds As New DataSet
 
-                ds.ReadXml(xmlr)
-                D1.Text = ds.Tables("D1").Rows(RandomNo).Item(0).ToString().Trim()
-                D2.Text = ds.Tables("D2").Rows(RandomNo).Item(0).ToString().Trim()
-                D3.Text = ds.Tables("D3").Rows(RandomNo).Item(0).ToString().Trim()
-                ' Ans is assigned last, so it keeps its earlier value if any step fails; the error
-                ' reaches the caller, and labels already set keep their new text.
-                Ans = CLng(ds.Tables("Ans").Rows(RandomNo).Item(0).ToString().Trim())
-            End Using
-        Catch ex As Exception
-            Throw
-        End Try
+            ds.ReadXml(xmlr)
+            D1.Text = ds.Tables("D1").Rows(RandomNo).Item(0).ToString().Trim()
+            D2.Text = ds.Tables("D2").Rows(RandomNo).Item(0).ToString().Trim()
+            D3.Text = ds.Tables("D3").Rows(RandomNo).Item(0).ToString().Trim()
+            ' Ans is assigned last, so it keeps its earlier value if any step fails; the error
+            ' reaches the caller, and labels already set keep their new text.
+            Ans = CLng(ds.Tables("Ans").Rows(RandomNo).Item(0).ToString().Trim())
+        End Using
     End Sub
     Public Sub Log(ByVal logMessage As String, ByVal w As TextWriter)
         w.Write(vbCrLf + "Log Entry : ")
